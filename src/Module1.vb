@@ -38,7 +38,7 @@ Module Module1
             End
         End If
 
-        If Mid(FilePath, Len(FilePath) - 3) <> ".esa" Then 'ESAファイルを指定しなかった場合の対処
+        If LCase(Mid(FilePath, Len(FilePath) - 3)) <> ".esa" Then 'ESAファイルを指定しなかった場合の対処
             MsgBox("ESAファイル以外が指定されました。" & vbCrLf & "ESAファイルを指定してください。", MsgBoxStyle.Exclamation, title)
             End
         End If
